@@ -110,8 +110,8 @@ Public Class MyPlugin
         End Try
 
         For Each entry As CCmdList In cmdList
-            ' Compare the DocumentLockModeChangedEventArgs with those stored in this entry 
-            If e.GlobalCommandName.ToUpper = entry.cmdName.ToUpper Or e.GlobalCommandName.ToUpper = "(C:" & entry.cmdName.ToUpper & ")" Then
+            ' Compare the command name, without underscores, with those stored in this entry 
+            If strName.ToUpper = entry.cmdName.ToUpper Or strName.ToUpper = "(C:" & entry.cmdName.ToUpper & ")" Then
 
                 If Not blnLicense Then
                     If Array.IndexOf(strDeniedCommands, entry.cmdName) <= -1 Then
