@@ -132,10 +132,65 @@ Public Class AcdbConnectTests
         Next
     End Sub
 
+    ' Writes an _install_.xml with that data_id into a new folder: the plug-in leaves each file it reads open.
+    Private Function InstallFolder(dataId As String) As String
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(InstallDir, Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllText(Path.Combine(folder, "_install_.xml"), "<install><license_id></license_id><data_id>" & dataId & "</data_id></install>")
+        Return folder
+    End Function
+
+    Private Shared Sub SetOdbc(server As String, driver As String)
+        SetRegistry("Software\ODBC\ODBC.INI\dordevex", "SERVER", server)
+        SetRegistry("Software\ODBC\ODBC.INI\ODBC Data Sources", "dordevex", driver)
+    End Sub
+
+    Private Shared Sub Shell(command As String)
+        Dim shellProcess As Process = Process.Start("bash", "-c """ & command & """")
+        shellProcess.WaitForExit()
+        Assert.Equal(0, shellProcess.ExitCode)
+    End Sub
+
+    ' The MariaDB server that .ci/run starts on 127.0.0.1 has the database dordevex and the user ODBC.
+    <Fact>
+    Public Sub CheckForLicenseTellsEachSetUp()
+        SetOdbc("127.0.0.1", "MariaDB Unicode")
+        Assert.Equal(3, Plugin.CheckForLicense(InstallFolder("MYSQL")))
+        SetOdbc("127.0.0.2", "MariaDB Unicode")
+        Assert.Equal(4, Plugin.CheckForLicense(InstallFolder("MYSQL")))
+        SetOdbc("127.0.0.1", Nothing)
+        Assert.Equal(3, Plugin.CheckForLicense(InstallFolder("MYSQL")))
+        SetOdbc(Nothing, "MariaDB Unicode")
+        Assert.Equal(6, Plugin.CheckForLicense(InstallFolder("MYSQL")))
+        Assert.Equal(5, Plugin.CheckForLicense(InstallFolder("SQLITE")))
+        Assert.Equal(7, Plugin.CheckForLicense(InstallFolder("")))
+        Assert.Equal(8, Plugin.CheckForLicense(InstallDir))
+    End Sub
+
+    <Fact>
+    Public Sub VetoShowsTheDatabaseDiagnosis()
+        Application.MenuGroups.Load("DordeVex")
+        Dim subtitle = Function(server As String) As String
+                           SetOdbc(server, "MariaDB Unicode")
+                           SetRegistry("Software\Zalnovik\NorvoRo", "InstallPath", InstallFolder("MYSQL"))
+                           Assert.True(Start("PLANTSCHEDULE"))
+                           Return Dialog(0)
+                       End Function
+        Assert.Equal("Not enough NorvoRo licenses available", subtitle("127.0.0.1"))
+        Assert.Equal("NorvoRo cannot connect to MySQL", subtitle("127.0.0.2"))
+        Assert.Equal("Unable to detect a NorvoRo installation", subtitle(Nothing))
+        Shell("mysqladmin shutdown")
+        Try
+            Assert.Equal("NorvoRo database connection interrupted", subtitle("127.0.0.1"))
+        Finally
+            Shell("(mysqld_safe > /dev/null 2>&1 &); for i in $(seq 30); do mysqladmin ping && exit; sleep 1; done; exit 1")
+        End Try
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         MyPlugin.LICENSEVALID = False
         Application.MenuGroups.Unload("DordeVex")
         SetRegistry("Software\Zalnovik\NorvoRo", "InstallPath", Nothing)
+        SetOdbc(Nothing, Nothing)
         Directory.Delete(InstallDir, True)
     End Sub
 End Class
