@@ -11,9 +11,9 @@ Public Class AcdbConnectTests
     Implements IDisposable
 
     Private Shared ReadOnly Plugin As MyPlugin = Initialized()
-    Protected ReadOnly InstallDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "acdbConnect-test-" & Guid.NewGuid().ToString("N"))).FullName
-    Protected Dialog As String()
-    Protected Editor As String
+    Private ReadOnly InstallDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "acdbConnect-test-" & Guid.NewGuid().ToString("N"))).FullName
+    Private Dialog As String()
+    Private Editor As String
     Private ClickLink As Boolean
 
     Private Shared Function Initialized() As MyPlugin
@@ -23,7 +23,7 @@ Public Class AcdbConnectTests
     End Function
 
     ' Starts a command as the host does and answers whether the plug-in vetoed it.
-    Protected Function Start(command As String) As Boolean
+    Private Function Start(command As String) As Boolean
         Dialog = Nothing
         Dim console As TextWriter = System.Console.Out
         Dim output As New StringWriter()
@@ -51,7 +51,7 @@ Public Class AcdbConnectTests
         Next
     End Sub
 
-    Protected Shared Sub SetRegistry(key As String, name As String, value As String)
+    Private Shared Sub SetRegistry(key As String, name As String, value As String)
         Using opened As RegistryKey = Registry.LocalMachine.CreateSubKey(key)
             If value Is Nothing Then opened.DeleteValue(name, False) Else opened.SetValue(name, value)
         End Using
