@@ -7,10 +7,12 @@
 set -e
 top=$(cd "$(dirname "$0")/.." && pwd)
 run=${RUN_DIR:-/tmp/ChangeFXCADLic-run}
-mkdir -p "$run/Autodesk Shared/AdskLicensing/Current/helper"
-cp "$top/stubs/AdskLicensingInstHelper/bin/Debug/net48/AdskLicensingInstHelper.exe" "$run/Autodesk Shared/AdskLicensing/Current/helper/"
-cp -n "$top/stubs/AdskLicensingInstHelper/bin/Debug/net48/products.txt" "$run/Autodesk Shared/AdskLicensing/Current/helper/"
-chmod +x "$run/Autodesk Shared/AdskLicensing/Current/helper/AdskLicensingInstHelper.exe"
+helper="$run/Autodesk Shared/AdskLicensing/Current/helper"
+built="$top/stubs/AdskLicensingInstHelper/bin/Debug/net48"
+mkdir -p "$helper"
+cp "$built/AdskLicensingInstHelper.exe" "$helper/"
+cp -n "$built/products.txt" "$helper/"
+chmod +x "$helper/AdskLicensingInstHelper.exe"
 ln -sfn "Autodesk Shared/AdskLicensing/Current/helper" "$run/Autodesk Shared\\AdskLicensing\\Current\\helper"
 cp "$top/stubs/explorer/bin/Debug/net48/explorer.exe" "$run/"
 cd "$run"
